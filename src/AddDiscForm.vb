@@ -135,7 +135,7 @@ Friend Class AddDiscForm
         lblStatus.Text = CStr(e.UserState)
     End Sub
     Private Sub loadWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles loadWorker.RunWorkerCompleted
-        Dim nFiles As Integer = disc(True)
+        Dim nFiles As Integer = disc.FileCount(True)
         Dim nFolders As Integer = disc.FolderCount(True)
         ' Restores the system renderer, replacing the path renderer set when loading started.
         stsStrip.RenderMode = ToolStripRenderMode.System

@@ -367,11 +367,11 @@ Partial Friend Class FindForm
         EnableDisableForm(False)
 
         ' Options are saved only when a search starts, not when the form closes.
-        settings.SetValue(MatchCaseXpath, MatchCaseToolStripMenuItem.Checked)
-        settings.SetValue(UseRegularExpressionsXpath, UseRegularExpressionsToolStripMenuItem.Checked)
-        settings.SetValue(SearchDiscsXpath, SearchDiscsToolStripMenuItem.Checked)
-        settings.SetValue(SearchFoldersXpath, SearchFoldersToolStripMenuItem.Checked)
-        settings.SetValue(SearchFilesXpath, SearchFilesToolStripMenuItem.Checked)
+        settings.BooleanValue(MatchCaseXpath) = MatchCaseToolStripMenuItem.Checked
+        settings.BooleanValue(UseRegularExpressionsXpath) = UseRegularExpressionsToolStripMenuItem.Checked
+        settings.BooleanValue(SearchDiscsXpath) = SearchDiscsToolStripMenuItem.Checked
+        settings.BooleanValue(SearchFoldersXpath) = SearchFoldersToolStripMenuItem.Checked
+        settings.BooleanValue(SearchFilesXpath) = SearchFilesToolStripMenuItem.Checked
 
         ' Suppresses repainting while matches are added. It ends in RunWorkerCompleted.
         lsv.BeginUpdate()
@@ -410,12 +410,12 @@ Partial Friend Class FindForm
         settings.LoadFormPosition(Me)
         lsv.Items.Clear()
 
-        MatchCaseToolStripMenuItem.Checked = settings.GetBooleanValue(MatchCaseXpath, False)
-        UseRegularExpressionsToolStripMenuItem.Checked = settings.GetBooleanValue(UseRegularExpressionsXpath, False)
+        MatchCaseToolStripMenuItem.Checked = settings.BooleanValue(MatchCaseXpath, False)
+        UseRegularExpressionsToolStripMenuItem.Checked = settings.BooleanValue(UseRegularExpressionsXpath, False)
         ' By default all three scopes are searched, without case matching or regular expressions.
-        SearchDiscsToolStripMenuItem.Checked = settings.GetBooleanValue(SearchDiscsXpath, True)
-        SearchFoldersToolStripMenuItem.Checked = settings.GetBooleanValue(SearchFoldersXpath, True)
-        SearchFilesToolStripMenuItem.Checked = settings.GetBooleanValue(SearchFilesXpath, True)
+        SearchDiscsToolStripMenuItem.Checked = settings.BooleanValue(SearchDiscsXpath, True)
+        SearchFoldersToolStripMenuItem.Checked = settings.BooleanValue(SearchFoldersXpath, True)
+        SearchFilesToolStripMenuItem.Checked = settings.BooleanValue(SearchFilesXpath, True)
 
     End Sub
 

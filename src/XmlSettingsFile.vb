@@ -165,6 +165,13 @@ Class XmlSettingsFile
         form.Size = SizeValue(String.Format("Forms/{0}/Size", form.Name), form.Size)
     End Sub
 
+    Public Sub SaveFormPosition(ByVal form As Form)
+        ' The counterpart of LoadFormPosition, writing the same three keys.
+        StringValue(String.Format("Forms/{0}/WindowState", form.Name)) = form.WindowState.ToString
+        PointValue(String.Format("Forms/{0}/Location", form.Name)) = form.Location
+        SizeValue(String.Format("Forms/{0}/Size", form.Name)) = form.Size
+    End Sub
+
 
 #End Region
 
