@@ -174,6 +174,22 @@ Friend Class AddDiscForm
     Private Sub cboDrive_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboDrive.SelectedIndexChanged
         RefreshDiscInformation()
     End Sub
+    Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
+        ' The catalog does not reject duplicates, so a disc it already holds by serial or by name
+        ' is added again only when the user confirms. No leaves the dialog open.
+        If catalog(disc.Serial) OrElse catalog(txtName.Text) Then
+            If (MsgBox(String.Format("The catalog already holds a disc with this serial number or the title ""{0}"". Are you sure you want to add it?", txtName.Text), MsgBoxStyle.YesNo, "Add Confirmation") = MsgBoxResult.No) Then
+                DialogResult = System.Windows.Forms.DialogResult.None
+                Exit Sub
+            End If
+        End If
+
+        disc.Name = txtName.Text
+        catalog.Add(disc)
+        catalog.Save()
+
+        settings(AddDiscDriveXpath) = cboDrive.Text
+    End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         If Not loadWorker Is Nothing Then
             ' Disabled so the scan is cancelled once; the dialog closes when the worker completes.

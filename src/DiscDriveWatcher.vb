@@ -34,9 +34,6 @@ Friend NotInheritable Class DiscDriveWatcher
 
             ' Start listening for events
             driveWatcher.Start()
-
-            ' Do something while waiting for events
-            Console.ReadLine()
         Catch ex As Exception
         End Try
     End Sub

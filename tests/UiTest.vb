@@ -110,13 +110,13 @@ Public MustInherit Class UiTest
 
     ''' <summary>
     ''' Answers the next message box with the button of that text ("Yes" or "No"), and keeps the
-    ''' box's message for the test.
+    ''' box's message (which Mono's message box keeps in a field) for the test.
     ''' </summary>
     Protected Shared Function AnswerMessageBox(ByVal answer As String) As Func(Of String)
         Dim message As String = Nothing
         WhenShown(Function(form) form.GetType().Name = "MessageBoxForm",
                   Sub(box)
-                      message = box.Controls.OfType(Of Label).Select(Function(label) label.Text).DefaultIfEmpty(box.Text).First()
+                      message = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(box))
                       box.Controls.OfType(Of Button).First(Function(button) button.Text.Replace("&", "") = answer).PerformClick()
                   End Sub)
         Return Function() message

@@ -204,6 +204,8 @@ Namespace Data
     End Function
     Public Sub Save()
       If doc Is Nothing Then Exit Sub
+      ' The data folder does not exist yet on a new profile.
+      IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Filename))
       ' Use the special XmlTextWriter to prevent the <?xml ... /> line from being written to the file.
       Using writer As New XmlTextWriter(Filename, Encoding.ASCII)
         writer.Formatting = Formatting.None
