@@ -46,8 +46,8 @@ Partial Friend Class FindForm
     End Function
 
     ''' <summary>
-    ''' Called on the worker thread. When case is ignored, searchText has already been lowered in
-    ''' btnFind_Click.
+    ''' Called on the worker thread. When case is ignored, plain searchText has already been lowered
+    ''' in btnFind_Click; a regular expression is not, as lowering "\D" would make it "\d".
     ''' </summary>
     Private Function IsMatch(ByVal input As String, ByVal matchText As String) As Boolean
 
@@ -381,7 +381,7 @@ Partial Friend Class FindForm
         prg.Visible = True
 
         Dim searchText As String = txtFind.Text
-        If Not MatchCaseToolStripMenuItem.Checked Then
+        If Not MatchCaseToolStripMenuItem.Checked AndAlso Not UseRegularExpressionsToolStripMenuItem.Checked Then
             searchText = searchText.ToLower
         End If
 
