@@ -89,6 +89,18 @@ Public MustInherit Class UiTest
     End Sub
 
     ''' <summary>
+    ''' Delivers a window message to the control, as the window system does for a key press or a
+    ''' mouse click.
+    ''' </summary>
+    Protected Shared Sub Send(ByVal control As Control, ByVal id As Integer, ByVal wParam As Integer, Optional ByVal lParam As Integer = 0)
+        control.WindowTarget.OnMessage(Message.Create(control.Handle, id, New IntPtr(wParam), New IntPtr(lParam)))
+        Pump()
+    End Sub
+
+    Protected Const KeyDown As Integer = &H100
+    Protected Const RightButtonDown As Integer = &H204
+
+    ''' <summary>
     ''' Runs the action on the first visible form that fits, once it is shown: from inside its
     ''' modal loop when a dialog is about to be opened.
     ''' </summary>
