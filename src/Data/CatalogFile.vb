@@ -207,7 +207,7 @@ Namespace Data
       ' The data folder does not exist yet on a new profile.
       IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Filename))
       ' Use the special XmlTextWriter to prevent the <?xml ... /> line from being written to the file.
-      Using writer As New XmlTextWriter(Filename, Encoding.ASCII)
+      Using writer As New XmlTextWriter(Filename, Encoding.UTF8)
         writer.Formatting = Formatting.None
         Using reader As New XmlNodeReader(doc)
           writer.WriteNode(reader, True)
