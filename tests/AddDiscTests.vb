@@ -109,20 +109,24 @@ Public Class AddDiscTests
     End Sub
 
     <Fact>
-    Public Sub ADiscSwappedWhileTheDialogIsOpenIsReadAgain()
-        drive.Insert("one.txt")
-
+    Public Sub ADiscInsertedOrSwappedWhileTheDialogIsOpenIsRead()
         Using main As MainForm = StartMainForm()
-            AddDisc(main,
+            WhenShown(Of AddDiscForm)(
                 Sub(form)
+                    ' An empty drive is listed but not ready.
+                    Assert.Equal(drive.MountPoint, form.cboDrive.Text)
+                    Assert.False(form.btnAdd.Enabled)
+                    Assert.Equal(String.Empty, form.lblSerial.Text)
+                    drive.Insert("one.txt")
+                    WaitFor(Function() form.lblStatus.Text = "1 file in 0 folders")
                     Dim firstSerial As String = form.lblSerial.Text
-                    Assert.Equal("1 file in 0 folders", form.lblStatus.Text)
                     drive.Insert("a/two.txt", "b/three.txt")
                     WaitFor(Function() form.lblStatus.Text = "2 files in 2 folders")
                     Assert.NotEqual(firstSerial, form.lblSerial.Text)
                     Assert.Equal(drive.MountPoint, form.lblVolume.Text)
                     form.btnCancel.PerformClick()
                 End Sub)
+            main.AddDiscToolStripMenuItem.PerformClick()
         End Using
     End Sub
 

@@ -1,11 +1,12 @@
 ''' <summary>
-''' A CD drive with a disc in it, for the tests: folders bind-mounted at a mount point that the CD
-''' drive stand-in (libcdrom.so, preloaded into the test host) reports as a CD-ROM. Needs root.
+''' A CD drive for the tests: the mount point that the CD drive stand-in (libcdrom.so, preloaded
+''' into the test host) reports as a CD-ROM. It begins empty; a disc is a folder bind-mounted there.
+''' Needs root.
 ''' </summary>
 Friend NotInheritable Class StandInDrive
     Implements IDisposable
 
-    Public ReadOnly MountPoint As String = NewTempFolder()
+    Public ReadOnly MountPoint As String = Path.Combine(Path.GetTempPath(), "DiscCatalogTests-" & Guid.NewGuid().ToString("N"))
     Private discs As Integer
 
     Public Sub New()
@@ -17,11 +18,12 @@ Friend NotInheritable Class StandInDrive
     ''' puts it into the drive in one step, over the disc already there.
     ''' </summary>
     Public Sub Insert(ByVal ParamArray files As String())
-        Dim root As String = NewTempFolder()
+        Dim root As String = Directory.CreateDirectory(MountPoint & "-" & discs).FullName
         For Each file As String In files
             Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(root, file)))
             IO.File.WriteAllText(Path.Combine(root, file), file)
         Next file
+        Directory.CreateDirectory(MountPoint)
         Run("mount", "--bind", root, MountPoint)
         discs += 1
     End Sub
@@ -31,10 +33,6 @@ Friend NotInheritable Class StandInDrive
             Run("umount", MountPoint)
         Next disc
     End Sub
-
-    Private Shared Function NewTempFolder() As String
-        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "DiscCatalogTests-" & Guid.NewGuid().ToString("N"))).FullName
-    End Function
 
     Private Shared Sub Run(ByVal command As String, ByVal ParamArray arguments As String())
         Using process As Process = Process.Start(New ProcessStartInfo(command, String.Join(" ", arguments.Select(Function(argument) """" & argument & """"))) With {.UseShellExecute = False})
