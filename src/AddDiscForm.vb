@@ -176,7 +176,7 @@ Friend Class AddDiscForm
     End Sub
     Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
         ' The catalog does not reject duplicates, so a disc it already holds by serial or by name
-        ' is added again only when the user confirms. No leaves the dialog open.
+        ' is added again only when the user confirms. No adds and saves nothing.
         If catalog(disc.Serial) OrElse catalog(txtName.Text) Then
             If (MsgBox(String.Format("The catalog already holds a disc with this serial number or the title ""{0}"". Are you sure you want to add it?", txtName.Text), MsgBoxStyle.YesNo, "Add Confirmation") = MsgBoxResult.No) Then
                 DialogResult = System.Windows.Forms.DialogResult.None

@@ -67,8 +67,7 @@ Public Class AddDiscTests
                     Dim question As Func(Of String) = AnswerMessageBox("No")
                     form.btnAdd.PerformClick()
                     Assert.Contains("""Holiday""", question())
-                    Pump()
-                    Assert.True(form.Visible)
+                    Assert.Equal(1, SavedCatalog().SelectNodes("/Catalog/CD").Count)
                     form.txtName.Text = "Work"
                     form.btnAdd.PerformClick()
                 End Sub)
