@@ -73,16 +73,19 @@ static int open_mountinfo(void)
 	if (real == NULL)
 		return -1;
 	fd = memfd_create("mountinfo", 0);
-	while (fd >= 0 && getline(&line, &size, real) > 0) {
+	if (fd < 0) {
+		fclose(real);
+		return -1;
+	}
+	while (getline(&line, &size, real) > 0) {
 		write(fd, line, strlen(line));
 		for (field = strtok(line, " "), i = 1; field != NULL && i < 5; i++)
 			field = strtok(NULL, " ");
 		mounted |= is_cdrom(field);
 	}
-	if (fd >= 0 && !mounted)
+	if (!mounted)
 		dprintf(fd, "9660 1 11:0 / %s ro - iso9660 /dev/cdrom ro\n", getenv("DISC_CATALOG_CDROM"));
-	if (fd >= 0)
-		lseek(fd, 0, SEEK_SET);
+	lseek(fd, 0, SEEK_SET);
 	free(line);
 	fclose(real);
 	return fd;
