@@ -242,7 +242,8 @@ Friend Class MainForm
 
 	Private Sub addDiscWorker_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles addDiscWorker.DoWork
 
-		AddDiscToolStripMenuItem.PerformClick()
+		' The click, and so the dialog, runs on the window's thread; the worker waits for it.
+		Invoke(New MethodInvoker(AddressOf AddDiscToolStripMenuItem.PerformClick))
 		addDiscWorker.Dispose()
 		addDiscWorker = Nothing
 

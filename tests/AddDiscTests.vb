@@ -134,14 +134,23 @@ Public Class AddDiscTests
         drive.Insert("readme.txt")
 
         Using main As MainForm = StartMainForm()
+            ' The dialog belongs to the window's thread, as one opened from the menu does.
+            Dim openedOnTheWindowsThread As Boolean? = Nothing
+            WhenShown(Of AddDiscForm)(
+                Sub(form)
+                    WaitFor(Function() form.IsHandleCreated)
+                    Pump()
+                    openedOnTheWindowsThread = Not form.InvokeRequired
+                    form.btnCancel.PerformClick()
+                End Sub)
+
             ' The shell's part: the registered message, sent to the window in front.
             Dim query As Message = Message.Create(main.Handle, AutoPlay.AutoPlayMsg, IntPtr.Zero, IntPtr.Zero)
             main.WindowTarget.OnMessage(query)
 
             Assert.Equal(New IntPtr(-1), query.Result)
-            WaitFor(Function() Application.OpenForms.OfType(Of AddDiscForm).Any())
-            Dim form As AddDiscForm = Application.OpenForms.OfType(Of AddDiscForm).First()
-            form.Invoke(Sub() form.btnCancel.PerformClick())
+            WaitFor(Function() openedOnTheWindowsThread.HasValue)
+            Assert.True(openedOnTheWindowsThread)
             WaitFor(Function() Not Application.OpenForms.OfType(Of AddDiscForm).Any())
         End Using
     End Sub
