@@ -85,6 +85,20 @@ Public Class AddDiscTests
     End Sub
 
     <Fact>
+    Public Sub ACatalogThatFailedToLoadIsReportedAndNotSavedOver()
+        WriteCatalog("<Catalog><CD name=""Holiday"" serial=""1"" volume=""OLD"" /><CD name=""Broken")
+        drive.Insert("readme.txt")
+        Dim message As Func(Of String) = AnswerMessageBox("OK")
+
+        Using main As MainForm = StartMainForm()
+            Assert.StartsWith("The catalog could not be loaded: ", message())
+            AddDisc(main, Sub(form) form.btnAdd.PerformClick())
+        End Using
+
+        Assert.EndsWith("<CD name=""Broken", IO.File.ReadAllText(GlobalVariables.CatalogFileName))
+    End Sub
+
+    <Fact>
     Public Sub CancelDuringAScanClosesWithoutAdding()
         drive.Insert("a/one.txt", "b/two.txt")
         ' A remembered drive that is not there: no scan starts until the user picks the drive.

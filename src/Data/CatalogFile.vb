@@ -120,6 +120,12 @@ Namespace Data
     Private Sub loadWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles loadWorker.RunWorkerCompleted
       loadWorker.Dispose()
       loadWorker = Nothing
+      If e.Error IsNot Nothing Then
+        ' A catalogue that failed to load is dropped, so that Save cannot write it over the file.
+        doc = Nothing
+        _discs.Clear()
+        MsgBox(String.Format("The catalog could not be loaded: {0}", e.Error.Message), MsgBoxStyle.Exclamation, "Load Error")
+      End If
       OnLoaded(EventArgs.Empty)
     End Sub
 
@@ -170,6 +176,7 @@ Namespace Data
     ''' Nothing here rejects a duplicate. The XML and the list are both appended.
     ''' </summary>
     Public Sub Add(ByVal disc As Disc)
+      If doc Is Nothing Then Exit Sub
       RootNode.AppendChild(disc.ToXmlElement(doc))
       _discs.Add(disc)
       OnDiscAdded(New DiscEventArgs(disc))
