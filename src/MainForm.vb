@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 
 Friend Class MainForm
 	Private WithEvents catalog As CatalogFile
-	Private lastLoadKey As String
+	Private lastLoadKey As TreeNode
 	Private WithEvents addDiscWorker As BackgroundWorker
 
 	Private Const DiscImageKey As String = "Disc"
@@ -16,8 +16,8 @@ Friend Class MainForm
 		Dim newNode As TreeNode
 
 		newNode = nodes.Add(item.Name)
-		' Name is set equal to Text so discs can be found by key, as catalog_DiscAdded does. With
-		' two discs of the same name, the key finds only one of them.
+		' Name is set equal to Text so discs can be found by key. With two discs of the same name,
+		' the key finds only one of them, so catalog_DiscAdded selects the new, last disc by index.
 		newNode.Name = newNode.Text
 		newNode.SelectedImageKey = imageKey
 		newNode.ImageKey = imageKey
@@ -70,7 +70,7 @@ Friend Class MainForm
 	Private Sub catalog_DiscAdded(ByVal sender As Object, ByVal e As DiscEventArgs) Handles catalog.DiscAdded
 
 		AddTreeNode(trv.Nodes, e.Disc, DiscImageKey)
-		trv.SelectedNode = trv.Nodes(e.Disc.Name)
+		trv.SelectedNode = trv.Nodes(trv.Nodes.Count - 1)
 		UpdateStatus()
 
 	End Sub
@@ -116,8 +116,7 @@ Friend Class MainForm
 		Me.Cursor = Cursors.WaitCursor
 
 		EnableFormInput(False)
-		' This is cleared so that after a reload, selecting the same path as before still refills
-		' the file list.
+		' This is cleared so that no node of the old tree is kept after a reload.
 		lastLoadKey = Nothing
 
 		lblStatus.Text = "Loading catalog..."
@@ -159,11 +158,11 @@ Friend Class MainForm
 
 		' Reselecting the node already shown skips the refill. The delete items above are still
 		' updated first.
-		If lastLoadKey = e.Node.FullPath Then
+		If lastLoadKey Is e.Node Then
 			Exit Sub
 		End If
 
-		lastLoadKey = e.Node.FullPath
+		lastLoadKey = e.Node
 		Me.Cursor = Cursors.WaitCursor
 
 		lsvFiles.BeginUpdate()

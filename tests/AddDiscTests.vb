@@ -75,12 +75,14 @@ Public Class AddDiscTests
 
             AddDisc(main,
                 Sub(form)
-                    form.txtName.Text = "Work again"
+                    form.txtName.Text = "Work"
                     Dim question As Func(Of String) = AnswerMessageBox("Yes")
                     form.btnAdd.PerformClick()
                     Assert.NotNull(question())
                 End Sub)
             Assert.Equal("3 discs containing 2 files in 0 folders", main.lblStatus.Text)
+            ' Of the two discs named "Work", the one just added is selected.
+            Assert.Same(main.trv.Nodes(2), main.trv.SelectedNode)
         End Using
     End Sub
 

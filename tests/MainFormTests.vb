@@ -53,6 +53,18 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub EachOfTwoDiscsOfTheSameNameListsItsOwnFiles()
+        WriteCatalog("<Catalog><CD name=""Photos"" serial=""1"" volume=""A""><File name=""a.txt"" date=""2019-07-14"" size=""1"" /></CD>" &
+                     "<CD name=""Photos"" serial=""2"" volume=""B""><File name=""b.txt"" date=""2019-07-14"" size=""2"" /></CD></Catalog>")
+
+        Using main As MainForm = StartMainForm()
+            main.trv.SelectedNode = main.trv.Nodes(1)
+            Pump()
+            Assert.Equal({"b.txt"}, main.lsvFiles.Items.Cast(Of ListViewItem).Select(Function(row) row.Text))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DeleteRemovesOnlyTheChosenDiscAfterYes()
         WriteSampleCatalog()
 
