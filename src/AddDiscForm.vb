@@ -151,6 +151,9 @@ Friend Class AddDiscForm
 
         If e.Cancelled Then
             DialogResult = System.Windows.Forms.DialogResult.Cancel
+        ElseIf e.Error IsNot Nothing Then
+            ' A scan that failed leaves a partial tree: the error shows, and Add stays disabled.
+            lblStatus.Text = e.Error.Message
         Else
             EnableForm(True)
         End If

@@ -139,6 +139,17 @@ Public Class AddDiscTests
                     WaitFor(Function() form.lblStatus.Text = "2 files in 2 folders")
                     Assert.NotEqual(firstSerial, form.lblSerial.Text)
                     Assert.Equal(drive.MountPoint, form.lblVolume.Text)
+
+                    ' A file whose name cannot be read stops the scan: the error shows, and the
+                    ' disc cannot be added.
+                    drive.Insert("c/four.txt")
+                    Using shell As Process = Process.Start(New ProcessStartInfo("bash") With {.UseShellExecute = False, .RedirectStandardInput = True})
+                        shell.StandardInput.WriteLine("touch ""{0}/c/bad""$'\xff'.txt", drive.MountPoint)
+                        shell.StandardInput.Close()
+                        shell.WaitForExit()
+                    End Using
+                    WaitFor(Function() form.lblStatus.Text.StartsWith("Could not find file"))
+                    Assert.False(form.btnAdd.Enabled)
                     form.btnCancel.PerformClick()
                 End Sub)
             main.AddDiscToolStripMenuItem.PerformClick()
