@@ -237,6 +237,10 @@ Partial Friend Class FindForm
             lsv.EndUpdate()
             ' E.g. 1 gives "1 match found" and 1234 gives "1,234 matches found".
             lblStatus.Text = String.Format("{0:#,0} match{1} found", lsv.Items.Count, If(lsv.Items.Count = 1, "", "es"))
+            ' A search that failed, e.g. on an invalid regular expression, shows its error instead.
+            If e.Error IsNot Nothing Then
+                lblStatus.Text = e.Error.Message
+            End If
             If lsv.Items.Count = 0 Then
                 Beep()
             End If

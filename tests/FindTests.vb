@@ -76,6 +76,8 @@ Public Class FindTests
 
                     SetOptions(form, matchCase:=False, regularExpressions:=True, discs:=False, folders:=False, files:=True)
                     Assert.Equal({"notes.txt", "report.doc"}, Search(form, "^\D+\.(TXT|doc)$").Select(Function(row) row.Split("|"c)(2)))
+                    Search(form, "(")
+                    Assert.Equal("parsing ""("" - Not enough )'s.", form.lblStatus.Text)
 
                     SetOptions(form, matchCase:=True, regularExpressions:=True, discs:=True, folders:=True, files:=True)
                     Assert.Empty(Search(form, "^[a-z]+\.JPG$"))
