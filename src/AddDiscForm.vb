@@ -45,6 +45,12 @@ Friend Class AddDiscForm
         loadWorker = New BackgroundWorker
         loadWorker.WorkerReportsProgress = True
         loadWorker.WorkerSupportsCancellation = True
+        ' The disc is made here, as the worker reads no controls. Its name is the volume name, which
+        ' RefreshDiscInformation puts into the name box next.
+        disc = New Disc(lblVolume.Text)
+        ' The serial comes back from the label text set in RefreshDiscInformation.
+        disc.Serial = CInt(lblSerial.Text)
+        disc.Volume = lblVolume.Text
         ' The drive is passed as the argument so the worker gets it from e.Argument rather than
         ' from the combo box.
         loadWorker.RunWorkerAsync(CType(cboDrive.SelectedItem, DriveInfo))
@@ -116,11 +122,6 @@ Friend Class AddDiscForm
 #Region " loadWorker Methods "
 
     Private Sub loadWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles loadWorker.DoWork
-        disc = New Disc(txtName.Text)
-        ' The serial comes back from the label text set in RefreshDiscInformation.
-        disc.Serial = CInt(lblSerial.Text)
-        disc.Volume = lblVolume.Text
-
         ' File enumeration follows
         Dim drive As DriveInfo = CType(e.Argument, DriveInfo)
         LoadFolderStucture(disc, drive.RootDirectory.FullName)
