@@ -250,8 +250,8 @@ Class XmlSettingsFile
 
 #Region "Public Methods"
     Public Sub Save()
-        ' Create the directory if it doesn't exist
-        If Not System.IO.Directory.Exists(System.IO.Path.GetDirectoryName(Me._filename)) Then
+        ' Create the directory if it doesn't exist; a bare file name is in the current one
+        If System.IO.Path.GetDirectoryName(Me._filename) <> String.Empty AndAlso Not System.IO.Directory.Exists(System.IO.Path.GetDirectoryName(Me._filename)) Then
             System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(Me._filename))
         End If
 
