@@ -43,6 +43,7 @@ Friend NotInheritable Class DiscDriveWatcher
         If driveWatcher IsNot Nothing Then
             driveWatcher.Stop()
             RemoveHandler driveWatcher.EventArrived, AddressOf OnDiscEventArrived
+            driveWatcher.Dispose()
         End If
     End Sub
 

@@ -252,6 +252,7 @@ Friend Class MainForm
 		Dim form As New AddDiscForm(catalog)
 
 		form.ShowDialog()
+		form.Dispose()
 
 	End Sub
 
@@ -282,6 +283,7 @@ Friend Class MainForm
 		Dim form As New FindForm(catalog)
 
 		form.ShowDialog(Me)
+		form.Dispose()
 
 	End Sub
 

@@ -198,6 +198,8 @@ Public Delegate Sub EventArrivedEventHandler(ByVal sender As Object, ByVal e As 
 ''' name or serial when its disc has gone.
 ''' </summary>
 Public Class ManagementEventWatcher
+    Inherits ComponentModel.Component
+
     Private ReadOnly query As WqlEventQuery
     Private ReadOnly gate As New Object
     Private timer As Threading.Timer
