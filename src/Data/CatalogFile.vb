@@ -173,7 +173,8 @@ Namespace Data
     End Function
 
     ''' <summary>
-    ''' Nothing here rejects a duplicate. The XML and the list are both appended.
+    ''' Nothing here rejects a duplicate. The XML and the list are both appended; a catalogue that
+    ''' failed to load takes no disc.
     ''' </summary>
     Public Sub Add(ByVal disc As Disc)
       If doc Is Nothing Then Exit Sub
