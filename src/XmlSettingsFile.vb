@@ -251,8 +251,9 @@ Class XmlSettingsFile
 #Region "Public Methods"
     Public Sub Save()
         ' Create the directory if it doesn't exist; a bare file name is in the current one
-        If System.IO.Path.GetDirectoryName(Me._filename) <> String.Empty AndAlso Not System.IO.Directory.Exists(System.IO.Path.GetDirectoryName(Me._filename)) Then
-            System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(Me._filename))
+        Dim folder As String = System.IO.Path.GetDirectoryName(Me._filename)
+        If folder <> String.Empty AndAlso Not System.IO.Directory.Exists(folder) Then
+            System.IO.Directory.CreateDirectory(folder)
         End If
 
         ' Always writes the whole document, replacing the file.
