@@ -164,7 +164,7 @@ Friend Class AddDiscForm
 
 #Region " driveWatcher Methods "
 
-    Private Sub cdWatcher_DiscEventArrived(ByVal sender As Object, ByVal e As System.Management.EventArrivedEventArgs) Handles driveWatcher.DiscEventArrived
+    Private Sub driveWatcher_DiscEventArrived(ByVal sender As Object, ByVal e As System.Management.EventArrivedEventArgs) Handles driveWatcher.DiscEventArrived
         If Not e.NewEvent.Properties("TargetInstance") Is Nothing Then
             ' WMI raises events off the UI thread, so the refresh is marshalled with Invoke.
             Invoke(New RefreshDiscInformationDelegate(AddressOf RefreshDiscInformation))

@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 
 Friend Class MainForm
 	Private WithEvents catalog As CatalogFile
-	Private lastLoadKey As TreeNode
+	Private lastShownNode As TreeNode
 	Private WithEvents addDiscWorker As BackgroundWorker
 
 	Private Const DiscImageKey As String = "Disc"
@@ -117,7 +117,7 @@ Friend Class MainForm
 
 		EnableFormInput(False)
 		' This is cleared so that no node of the old tree is kept after a reload.
-		lastLoadKey = Nothing
+		lastShownNode = Nothing
 
 		lblStatus.Text = "Loading catalog..."
 
@@ -158,11 +158,11 @@ Friend Class MainForm
 
 		' Reselecting the node already shown skips the refill. The delete items above are still
 		' updated first.
-		If lastLoadKey Is e.Node Then
+		If lastShownNode Is e.Node Then
 			Exit Sub
 		End If
 
-		lastLoadKey = e.Node
+		lastShownNode = e.Node
 		Me.Cursor = Cursors.WaitCursor
 
 		lsvFiles.BeginUpdate()
