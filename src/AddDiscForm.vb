@@ -27,7 +27,7 @@ Friend Class AddDiscForm
         Dim query As String = String.Format("Select * From Win32_LogicalDisk " & _
                                             "Where DeviceID='{0}' And DriveType={1}",
                                             cboDrive.Text.Substring(0, 2),
-                                            5)
+                                            CInt(DriveType.CDRom))
         Dim searcher As New ManagementObjectSearcher(query)
         Dim collection As ManagementObjectCollection = searcher.Get()
         ' Requires a ready CD drive. The query filters on DriveType 5, and an empty result leaves

@@ -26,7 +26,7 @@ Friend NotInheritable Class DiscDriveWatcher
             ' Win32_LogicalDisk.DriveType = 5 indicates a CD drive
             ' http://msdn.microsoft.com/en-us/library/aa394132(VS.85).aspx
             query.Condition = String.Format("TargetInstance ISA 'Win32_LogicalDisk' and TargetInstance.DriveType = {0}", _
-                                            5)
+                                            CInt(IO.DriveType.CDRom))
             driveWatcher = New ManagementEventWatcher(scope, query)
 
             ' Register an event handler

@@ -294,10 +294,10 @@ Partial Friend Class FindForm
             ' Set an image depending on the column.
 
             Case DiscColumnHeader.DisplayIndex
-                img = FileIconFunctions.fileIconImageList.Images("disc")
+                img = FileIconFunctions.fileIconImageList.Images(FileIconFunctions.DiscImageKey)
 
             Case PathColumnHeader.DisplayIndex
-                img = FileIconFunctions.fileIconImageList.Images("folder")
+                img = FileIconFunctions.fileIconImageList.Images(FileIconFunctions.FolderImageKey)
 
             Case FilenameColumnHeader.DisplayIndex
 

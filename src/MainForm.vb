@@ -330,8 +330,8 @@ Friend Class MainForm
 
 		lsvFiles.SmallImageList = FileIconFunctions.fileIconImageList
 		' The list's image list gets disc and folder icons under the keys "disc" and "folder".
-		FileIconFunctions.fileIconImageList.Images.Add("disc", iml.Images(DiscImageKey))
-		FileIconFunctions.fileIconImageList.Images.Add("folder", iml.Images(ClosedFolderImageKey))
+		FileIconFunctions.fileIconImageList.Images.Add(FileIconFunctions.DiscImageKey, iml.Images(DiscImageKey))
+		FileIconFunctions.fileIconImageList.Images.Add(FileIconFunctions.FolderImageKey, iml.Images(ClosedFolderImageKey))
 	End Sub
 
 	Private Sub MainForm_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing

@@ -204,12 +204,12 @@ Class XmlSettingsFile
             node = parent.AppendChild(document.CreateElement(entry))
         End If
 
-        Return CreateXPath(node, String.Join("/", entries.Skip(1).ToArray()))
+        Return CreateXPath(node, String.Join(PathSeparator, entries.Skip(1).ToArray()))
     End Function
 
     Private Sub SetElementText(ByVal xpath As String, ByVal value As String)
         ' Trailing slashes are trimmed so "Forms/Main/" names the same element as "Forms/Main".
-        xpath = xpath.TrimEnd("/"c)
+        xpath = xpath.TrimEnd(PathSeparator)
         Dim node As XmlNode = CreateXPath(rootNode, xpath)
 
         ' InnerText replaces all children, so writing text at "Forms/Main" would drop Location and
@@ -218,7 +218,7 @@ Class XmlSettingsFile
     End Sub
 
     Private Function GetElementText(ByVal xpath As String, Optional ByVal defaultValue As String = "") As String
-        xpath = xpath.TrimEnd("/"c)
+        xpath = xpath.TrimEnd(PathSeparator)
         ' Reading never creates elements; the whole path goes straight to XPath.
         Dim node As XmlNode = rootNode.SelectSingleNode(xpath)
 

@@ -153,7 +153,7 @@ Namespace Data
 
     Private Sub AddChildFolders(ByVal parent As FileContainerNode, ByVal parentElement As XmlElement)
       Dim child As Folder
-      For Each childElement As XmlElement In parentElement.SelectNodes("Folder")
+      For Each childElement As XmlElement In parentElement.SelectNodes(Folder.ElementTag)
         child = New Folder(parent, childElement)
         parent.Folders.Add(child)
         AddChildFolders(child, childElement)

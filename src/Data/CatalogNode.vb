@@ -23,7 +23,7 @@ Namespace Data
         Dim current As CatalogNode = Me, result As String = current.Path
         While current.Parent IsNot Nothing
           current = current.Parent
-          result = current.Path & "\" & result
+          result = current.Path & PathSeparator & result
         End While
         Return result
       End Get
@@ -47,7 +47,7 @@ Namespace Data
     ''' </summary>
     Public Overridable ReadOnly Property Path() As String
       Get
-        If Name.Contains("\") Then Return Name.Replace(PathSeparator, "/"c)
+        If Name.Contains(PathSeparator) Then Return Name.Replace(PathSeparator, "/"c)
         Return Name
       End Get
     End Property
