@@ -53,7 +53,7 @@ Friend Class AddDiscForm
         disc.Volume = lblVolume.Text
         ' The drive is passed as the argument so the worker gets it from e.Argument rather than
         ' from the combo box.
-        loadWorker.RunWorkerAsync(CType(cboDrive.SelectedItem, DriveInfo))
+        loadWorker.RunWorkerAsync(drive)
     End Sub
     Private Sub LoadFolderStucture(ByVal parentFolder As FileContainerNode, ByVal parentFolderPath As String)
         ' Sort directories before file in order to generate edit friendly

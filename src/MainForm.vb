@@ -52,14 +52,12 @@ Friend Class MainForm
 	End Function
 
 	Public Function SelectNode(ByVal node As CatalogNode) As Boolean
-		Dim tempNode As CatalogNode = node
-
 		' Files have no tree node, so the folder holding the file is selected instead.
-		If TypeOf tempNode Is File Then
-			tempNode = tempNode.Parent
+		If TypeOf node Is File Then
+			node = node.Parent
 		End If
 
-		Return SelectNode(trv.Nodes, tempNode)
+		Return SelectNode(trv.Nodes, node)
 	End Function
 
 	Private Sub UpdateStatus()

@@ -1,8 +1,5 @@
 Imports System.Drawing
 Imports System.Windows.Forms
-Imports System.Windows.Forms.Control
-Imports System.Windows.Forms.ToolStripRenderer
-Imports System.Windows.Forms.ToolStripStatusLabel
 
 Friend Class PathToolStripRenderer
     Inherits ToolStripSystemRenderer

@@ -97,7 +97,6 @@ Namespace Data
       If String.IsNullOrEmpty(Filename) Then Exit Sub
       If Not IO.File.Exists(Filename) Then Exit Sub
       doc.Load(Filename)
-      Dim count As Integer = DiscCount
       Dim currentDisc As Disc
       For Each element As XmlElement In doc.SelectNodes(String.Format("//{0}", Disc.ElementTag))
         currentDisc = New Disc(element)
