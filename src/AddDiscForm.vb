@@ -55,7 +55,7 @@ Friend Class AddDiscForm
         ' from the combo box.
         loadWorker.RunWorkerAsync(drive)
     End Sub
-    Private Sub LoadFolderStucture(ByVal parentFolder As FileContainerNode, ByVal parentFolderPath As String)
+    Private Sub LoadFolderStructure(ByVal parentFolder As FileContainerNode, ByVal parentFolderPath As String)
         ' Sort directories before file in order to generate edit friendly
         ' xml.
 
@@ -73,7 +73,7 @@ Friend Class AddDiscForm
             loadWorker.ReportProgress(0, subFolder.FullPath)
 
             ' Recurse on each sub directory
-            LoadFolderStucture(subFolder, subFolderPath)
+            LoadFolderStructure(subFolder, subFolderPath)
         Next
 
         If loadWorker.CancellationPending Then Exit Sub
@@ -124,7 +124,7 @@ Friend Class AddDiscForm
     Private Sub loadWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles loadWorker.DoWork
         ' File enumeration follows
         Dim drive As DriveInfo = CType(e.Argument, DriveInfo)
-        LoadFolderStucture(disc, drive.RootDirectory.FullName)
+        LoadFolderStructure(disc, drive.RootDirectory.FullName)
 
         ' Initiate cancel
         If loadWorker.CancellationPending Then
